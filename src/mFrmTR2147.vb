@@ -346,6 +346,14 @@ Public Class mFrmTR2147
 
         Dim w_int As Integer
 
+        ' Under Mono a Close in Load (message 90) leaves the form open, so Shown closes it when no
+        ' definition was read. Mono closes no disabled form, so it is enabled first.
+        If gudt項目Data(C_基本).mstrMemo1 Is Nothing Then
+            Enabled = True
+            Close()
+            Exit Sub
+        End If
+
         'プリント範囲設定イベント
         With gFrmプリント範囲
             AddHandler .Frmプリント範囲_ShownGo, New Frmプリント範囲.mFrmプリント範囲.Frmプリント範囲_ShownGoEventHandler(AddressOf gFrmプリント範囲_ShownGo)
@@ -473,7 +481,8 @@ Public Class mFrmTR2147
             'フォーム表示
             .ShowDialog()
             ' ShowDialog blocks until the range form closes, so this form closes only after the
-            ' user leaves that form.
+            ' user leaves that form. Mono closes no disabled form, so it is enabled first.
+            Enabled = True
             Close()
         End With
 
@@ -1840,7 +1849,7 @@ Public Class mFrmTR2147
         Dim w_int As Integer
         Dim w_Row As DataRow
         Dim w_strSelect As String = _
-                  "TENPO , SUB , SYOHN "
+                  "TENPO , SUB , LANK "
         Dim w_dtb As DataTable
         Dim w_dvw As DataView
         Dim w_drwM As DataRowView

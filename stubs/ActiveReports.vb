@@ -394,35 +394,30 @@ Namespace DataDynamics.ActiveReports
                 If mdoc Is Nothing Then Exit Sub
                 Dim sng As Single = msngScale
                 For i As Integer = 0 To mdoc.Pages.Count - 1
-                    Dim g = e.Graphics
-                    Dim state = g.Save()
-                    g.TranslateTransform(20, AutoScrollPosition.Y + 10 + i * (mdoc.PageHeight * sng + 20))
-                    g.ScaleTransform(sng, sng)
-                    g.FillRectangle(Brushes.White, 0, 0, mdoc.PageWidth, mdoc.PageHeight)
-                    subDrawPage(g, mdoc.Pages(i))
-                    g.Restore(state)
+                    Dim sngTop As Single = AutoScrollPosition.Y + 10 + i * (mdoc.PageHeight * sng + 20)
+                    e.Graphics.FillRectangle(Brushes.White, 20, sngTop, mdoc.PageWidth * sng, mdoc.PageHeight * sng)
+                    subDrawPage(e.Graphics, mdoc.Pages(i), sng, 20, sngTop)
                 Next
             End Sub
 
-            ''' <summary>Draws a page in inch units.</summary>
-            Public Shared Sub subDrawPage(ByVal g As Graphics, ByVal page As Page)
-                Using pen As New Pen(Color.Black, 0.01F)
-                    For Each p In page.Items
-                        Select Case p.Kind
-                            Case "Band"
-                                Using br As New SolidBrush(p.BackColor)
-                                    g.FillRectangle(br, p.X, p.Y, p.W, p.H)
-                                End Using
-                            Case "Line"
-                                g.DrawLine(pen, p.X, p.Y, p.X + p.W, p.Y + p.H)
-                            Case Else
-                                Using f As New Font("IPAGothic", p.FontSize / 72.0F, If(p.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Inch)
-                                    Dim sf As New StringFormat With {.Alignment = If(p.Alignment = "Right", StringAlignment.Far, If(p.Alignment = "Center", StringAlignment.Center, StringAlignment.Near))}
-                                    g.DrawString(p.Text, f, Brushes.Black, New RectangleF(p.X, p.Y, p.W, p.H), sf)
-                                End Using
-                        End Select
-                    Next
-                End Using
+            ''' <summary>Draws a page at (sngX, sngY), sngScale pixels to the inch.</summary>
+            Public Shared Sub subDrawPage(ByVal g As Graphics, ByVal page As Page, ByVal sngScale As Single, ByVal sngX As Single, ByVal sngY As Single)
+                For Each p In page.Items
+                    Dim rect As New RectangleF(sngX + p.X * sngScale, sngY + p.Y * sngScale, p.W * sngScale, p.H * sngScale)
+                    Select Case p.Kind
+                        Case "Band"
+                            Using br As New SolidBrush(p.BackColor)
+                                g.FillRectangle(br, rect)
+                            End Using
+                        Case "Line"
+                            g.DrawLine(Pens.Black, rect.Left, rect.Top, rect.Right, rect.Bottom)
+                        Case Else
+                            Using f As New Font("IPAGothic", Math.Max(p.FontSize * sngScale / 72.0F, 1), If(p.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
+                                Dim sf As New StringFormat With {.Alignment = If(p.Alignment = "Right", StringAlignment.Far, If(p.Alignment = "Center", StringAlignment.Center, StringAlignment.Near))}
+                                g.DrawString(p.Text, f, Brushes.Black, rect, sf)
+                            End Using
+                    End Select
+                Next
             End Sub
         End Class
     End Namespace

@@ -16,7 +16,14 @@ Public Module modDb
                     cmd.Parameters.AddWithValue("@p" & i, objPara(i))
                 Next
                 Using rdr = cmd.ExecuteReader()
-                    dtb.Load(rdr)
+                    For i As Integer = 0 To rdr.FieldCount - 1
+                        dtb.Columns.Add(rdr.GetName(i), rdr.GetFieldType(i))
+                    Next
+                    Dim objRow(rdr.FieldCount - 1) As Object
+                    While rdr.Read()
+                        rdr.GetValues(objRow)
+                        dtb.Rows.Add(objRow)
+                    End While
                 End Using
             End Using
         End Using

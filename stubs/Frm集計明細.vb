@@ -67,8 +67,13 @@ Namespace Frm集計明細
             Array.Clear(gParaソート, 0, gParaソート.Length)
         End Sub
 
-        Protected Overrides Sub OnShown(ByVal e As EventArgs)
-            MyBase.OnShown(e)
+        ''' <summary>Each time the window is shown (once per ShowDialog) it runs the query and closes.</summary>
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub実行))
+        End Sub
+
+        Private Sub sub実行()
             Refresh()
             Try
                 sub集計()
