@@ -649,8 +649,8 @@ Module ModTR2147_Main
                 DR.Item("DKIN") = P_cls商品.mudtSYOHN(0).mdecDKIN
                 gdtbSyohn_Sub.Rows.Add(DR)
 
-                ' A store-specific read also seeds a store-0 row when none exists, carrying only
-                ' the name and UKIN.
+                ' A store-specific read also seeds a store-0 row when none exists, carrying the
+                ' name and the three prices, so that store-total rows (99999) print them too.
                 If intTenpo > 0 Then
 
                     strSearchKey(0) = 0
@@ -662,6 +662,8 @@ Module ModTR2147_Main
                         DR.Item("SYOHN") = lngCd
                         DR.Item("NAME") = P_cls商品.mudtSYOHN(0).mstrNM
                         DR.Item("UKIN") = P_cls商品.mudtSYOHN(0).mdecUKIN
+                        DR.Item("TEIKA") = P_cls商品.mudtSYOHN(0).mdecTEIKA
+                        DR.Item("DKIN") = P_cls商品.mudtSYOHN(0).mdecDKIN
                         gdtbSyohn_Sub.Rows.Add(DR)
                     End If
 

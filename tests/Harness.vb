@@ -16,6 +16,7 @@ Public Class Harness
 
     ''' <summary>Removes the settings, definitions, database and printer output of earlier runs.</summary>
     Public Shared Sub Clean()
+        clsCommDB.mclsCommDB.gfncShowDialog = Function(dlg) DialogResult.Cancel
         For Each strDir In {"INI", "DB", "PRINTER", "OUT"}
             If Directory.Exists(Path.Combine(AppPath, strDir)) Then Directory.Delete(Path.Combine(AppPath, strDir), True)
         Next
@@ -62,6 +63,8 @@ Public Class Harness
         gFrm集計明細 = New Frm集計明細.mFrm集計明細
         gFrmプリント範囲 = New Frmプリント範囲.mFrmプリント範囲
         gdtbMain = New DataTable
+        ReDim gudtCommandData(5) : ReDim gudt帳票ヘッダー項目Data(4) : ReDim gudt項目Data(25)
+        ReDim gudtチェックボックス項目Data(3) : ReDim gudtラジオボックス項目Data(3)
         gdtbSyohn_Sub = New DataTable
     End Sub
 
@@ -78,10 +81,12 @@ Public Class Harness
         Try
             subReset()
             Dim frm As New mFrmTR2147
-            Dim blnBusy As Boolean = False
             Dim sw = Diagnostics.Stopwatch.StartNew()
+            ' Mono fires no timer again while its Tick runs, so the modal windows that a step opens
+            ' are handled by a second timer.
+            Dim tmrWatch As New Windows.Forms.Timer With {.Interval = 50}
             Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
-            AddHandler tmr.Tick,
+            AddHandler tmrWatch.Tick,
                 Sub()
                     For Each f In Application.OpenForms.Cast(Of Form)().ToList()
                         If Not f.Visible Then Continue For
@@ -93,15 +98,17 @@ Public Class Harness
                         End If
                     Next
                     If sw.ElapsedMilliseconds > 90000 Then
-                        tmr.Stop()
+                        tmrWatch.Stop()
                         mError = If(mError, New TimeoutException("script timed out"))
                         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
                             f.Close()
                         Next
                     End If
+                End Sub
+            AddHandler tmr.Tick,
+                Sub()
                     Dim dlg = gFrmプリント範囲
-                    If blnBusy OrElse dlg Is Nothing OrElse Not dlg.Visible OrElse mSteps.Count = 0 Then Exit Sub
-                    blnBusy = True
+                    If dlg Is Nothing OrElse Not dlg.Visible OrElse mSteps.Count = 0 Then Exit Sub
                     Try
                         mSteps.Dequeue()(dlg)
                     Catch ex As Exception
@@ -109,11 +116,12 @@ Public Class Harness
                         mSteps.Clear()
                         dlg.subFkey_Press(1)
                     End Try
-                    blnBusy = False
                 End Sub
+            tmrWatch.Start()
             tmr.Start()
             Application.Run(frm)
             tmr.Stop()
+            tmrWatch.Stop()
         Catch ex As Exception
             mError = ex
         End Try
