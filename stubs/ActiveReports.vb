@@ -248,6 +248,7 @@ Namespace DataDynamics.ActiveReports
                     If grpH IsNot Nothing Then subDraw(grpH, dicNow)
                     objGroup = objKey
                 End If
+                subBind(det, dicNow)
                 det.subFormat()
                 subSection(det, dicNow, hdr, ftr, grpH)
                 subAddSums(grpF, dicNow)
@@ -323,7 +324,16 @@ Namespace DataDynamics.ActiveReports
             subDraw(sec, dicValues)
         End Sub
 
+        ''' <summary>Puts the record's field values into the section's bound controls.</summary>
+        Private Sub subBind(ByVal sec As Section, ByVal dicValues As Dictionary(Of String, Object))
+            Dim obj As Object = Nothing
+            For Each ctl In sec.Controls
+                If ctl.DataField <> "" AndAlso dicValues IsNot Nothing AndAlso dicValues.TryGetValue(ctl.DataField, obj) Then ctl.Text = If(obj Is Nothing, "", CStr(obj))
+            Next
+        End Sub
+
         Private Sub subDraw(ByVal sec As Section, ByVal dicValues As Dictionary(Of String, Object))
+            subBind(sec, dicValues)
             If sec.BackColor <> Color.Transparent Then
                 mpage.Items.Add(New PageItem With {.Kind = "Band", .X = 0, .Y = msngY, .W = Document.PageWidth, .H = sec.Height, .BackColor = sec.BackColor})
             End If
@@ -332,14 +342,10 @@ Namespace DataDynamics.ActiveReports
                 Dim item As New PageItem With {.Kind = If(TypeOf ctl Is Line, "Line", "Text"), .X = ctl.Left, .Y = msngY + ctl.Top,
                     .W = ctl.Width, .H = ctl.Height, .FontSize = ctl.FontSize, .Bold = ctl.Bold, .Alignment = ctl.Alignment}
                 Dim txt = TryCast(ctl, TextBox)
-                Dim obj As Object = Nothing
                 If txt IsNot Nothing AndAlso txt.SummaryType = SummaryType.PageCount Then
                     mlstPageNo.Add(Tuple.Create(item, txt, Document.Pages.Count, mintGroupNo, mintGroupPage))
                 ElseIf txt IsNot Nothing AndAlso txt.SummaryType = SummaryType.SubTotal Then
                     item.Text = If(txt.mblnSum, txt.mdecSum.ToString(If(txt.OutputFormat = "", "#,##0", txt.OutputFormat)), "")
-                ElseIf ctl.DataField <> "" AndAlso dicValues IsNot Nothing AndAlso dicValues.TryGetValue(ctl.DataField, obj) Then
-                    ctl.Text = If(obj Is Nothing, "", CStr(obj))
-                    item.Text = ctl.Text
                 Else
                     item.Text = ctl.Text
                 End If

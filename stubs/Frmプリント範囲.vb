@@ -302,8 +302,9 @@ Namespace Frmプリント範囲
                 End With
             Next
             For g As Integer = 1 To 3
-                If g <= 2 Then subGroup_Set(mgbxChk(g), gudtチェックボックス項目Data(g), Enumerable.Range(1, 6).Select(Function(n) CType(mchk(g, n), ButtonBase)).ToArray())
-                subGroup_Set(mgbxRbn(g), gudtラジオボックス項目Data(g), Enumerable.Range(1, 6).Select(Function(n) CType(mrbn(g, n), ButtonBase)).ToArray())
+                Dim intGroup As Integer = g
+                If g <= 2 Then subGroup_Set(mgbxChk(g), gudtチェックボックス項目Data(g), Enumerable.Range(1, 6).Select(Function(n) CType(mchk(intGroup, n), ButtonBase)).ToArray())
+                subGroup_Set(mgbxRbn(g), gudtラジオボックス項目Data(g), Enumerable.Range(1, 6).Select(Function(n) CType(mrbn(intGroup, n), ButtonBase)).ToArray())
             Next
             MyBase.OnLoad(e)
         End Sub
