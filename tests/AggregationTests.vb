@@ -2,18 +2,6 @@
 <Collection("program")>
 Public Class AggregationTests
 
-    ''' <summary>Presses F5 and closes the viewer that it opens.</summary>
-    Private Shared Function F5(ByVal ParamArray acts() As Action(Of Frmプリント範囲.mFrmプリント範囲)) As Harness
-        Dim h As New Harness
-        h.Handlers("mFrmRptPrint") = Sub(f) f.Close()
-        For Each a In acts
-            h.Step(a)
-        Next
-        h.Step(Sub(d) d.subFkey_Press(1))
-        h.Run()
-        Return h
-    End Function
-
     Private Shared Function Slot(ByVal i As Integer) As String
         Return gudtDataHani(i).intDate_S & "-" & gudtDataHani(i).intDate_E & " " & gudtDataHani(i).strDate
     End Function
@@ -26,7 +14,7 @@ Public Class AggregationTests
     Public Sub BusinessYearRanksEachStoreAndTheStoreTotal()
         Harness.Clean()
         Harness.SeedSales()
-        F5(Sub(d)
+        Harness.Play(Sub(d)
                d.txt日付From.Text = "2026/12/16"
                d.subFkey_Press(5)
            End Sub)
@@ -43,7 +31,7 @@ Public Class AggregationTests
         Harness.Clean()
         Harness.SeedSales(20)
         Dim strSlots As New List(Of String)
-        F5(Sub(d)
+        Harness.Play(Sub(d)
                d.txt日付From.Text = "2026/12/16"
                d.subFkey_Press(5)
                strSlots.Add(Slot(1))
@@ -66,7 +54,7 @@ Public Class AggregationTests
         Harness.Clean()
         Harness.SeedSales()
         Dim strRows As New List(Of String())
-        F5(Sub(d)
+        Harness.Play(Sub(d)
                d.txt日付From.Text = "2026/12/16"
                d.txtレポートFrom.Text = "2"
                d.chk1_2.Checked = False
@@ -86,7 +74,7 @@ Public Class AggregationTests
         Harness.Clean()
         Harness.SeedSales()
         Dim strMsg As New List(Of String)
-        Dim h = F5(Sub(d)
+        Dim h = Harness.Play(Sub(d)
                        d.chk1_1.Checked = False
                        d.chk1_2.Checked = False
                        d.subFkey_Press(8)

@@ -5,7 +5,7 @@ Imports Mono.Data.Sqlite
 ''' Starts the program as its start does (a fresh mFrmTR2147 in the program folder, which is this
 ''' output folder), then plays a script of steps on the print-range dialog while it is open. Modal
 ''' windows that a step opens are handled by the handlers given for their type names; message
-''' boxes are read and closed.
+''' boxes are read and closed, and so is the report viewer unless a handler says otherwise.
 ''' </summary>
 Public Class Harness
     Public Shared ReadOnly AppPath As String = Application.StartupPath
@@ -13,6 +13,10 @@ Public Class Harness
     Public ReadOnly Handlers As New Dictionary(Of String, Action(Of Form))
     Private ReadOnly mSteps As New Queue(Of Action(Of Frmプリント範囲.mFrmプリント範囲))
     Private mError As Exception
+
+    Public Sub New()
+        Handlers("mFrmRptPrint") = Sub(f) f.Close()
+    End Sub
 
     ''' <summary>Removes the settings, definitions, database and printer output of earlier runs.</summary>
     Public Shared Sub Clean()
@@ -46,10 +50,6 @@ Public Class Harness
              "(2,20260601,4901,7),(2,20260602,4902,1),(2,20261210,4903,4),(2,20250301,4902,50);")
     End Sub
 
-    Public Sub [Step](ByVal act As Action(Of Frmプリント範囲.mFrmプリント範囲))
-        mSteps.Enqueue(act)
-    End Sub
-
     ''' <summary>Puts the program's globals back as a new process has them.</summary>
     Private Shared Sub subReset()
         mcnnMate = New System.Data.OracleClient.OracleConnection
@@ -66,15 +66,6 @@ Public Class Harness
         ReDim gudtCommandData(5) : ReDim gudt帳票ヘッダー項目Data(4) : ReDim gudt項目Data(25)
         ReDim gudtチェックボックス項目Data(3) : ReDim gudtラジオボックス項目Data(3)
         gdtbSyohn_Sub = New DataTable
-    End Sub
-
-    ''' <summary>Runs the program until it closes; the script should end with F1.</summary>
-    Public Sub Run()
-        Dim th As New Thread(AddressOf subRun)
-        th.SetApartmentState(ApartmentState.STA)
-        th.Start()
-        If Not th.Join(120000) Then Throw New TimeoutException("the program did not close")
-        If mError IsNot Nothing Then Throw New Exception("step failed", mError)
     End Sub
 
     Private Sub subRun()
@@ -127,14 +118,22 @@ Public Class Harness
         End Try
     End Sub
 
-    ''' <summary>Starts the program, plays the steps, and presses F1 at the end.</summary>
+    ''' <summary>Starts the program, plays the steps on the dialog, presses F1 and waits until the program closes.</summary>
+    Public Sub Run(ByVal ParamArray acts() As Action(Of Frmプリント範囲.mFrmプリント範囲))
+        For Each a In acts
+            mSteps.Enqueue(a)
+        Next
+        mSteps.Enqueue(Sub(d) d.subFkey_Press(1))
+        Dim th As New Thread(AddressOf subRun)
+        th.SetApartmentState(ApartmentState.STA)
+        th.Start()
+        If Not th.Join(120000) Then Throw New TimeoutException("the program did not close")
+        If mError IsNot Nothing Then Throw New Exception("step failed", mError)
+    End Sub
+
     Public Shared Function Play(ByVal ParamArray acts() As Action(Of Frmプリント範囲.mFrmプリント範囲)) As Harness
         Dim h As New Harness
-        For Each a In acts
-            h.Step(a)
-        Next
-        h.Step(Sub(d) d.subFkey_Press(1))
-        h.Run()
+        h.Run(acts)
         Return h
     End Function
 End Class

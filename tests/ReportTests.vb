@@ -19,12 +19,10 @@ Public Class ReportTests
                                          doc = CType(f.Controls(0), DataDynamics.ActiveReports.Viewer.Viewer).Document
                                          f.Close()
                                      End Sub
-        h.Step(Sub(d)
-                   TwoMonths(d)
-                   d.subFkey_Press(5)
-               End Sub)
-        h.Step(Sub(d) d.subFkey_Press(1))
-        h.Run()
+        h.Run(Sub(d)
+                  TwoMonths(d)
+                  d.subFkey_Press(5)
+              End Sub)
         Dim strPage = doc.Pages.Select(Function(p) Text.RegularExpressions.Regex.Replace(p.GetText(), " +", " ").Split(CChar(vbLf))).ToArray()
         Assert.Equal(3, strPage.Length)
         Assert.Contains("店舗 1 本店", strPage(0))

@@ -21,25 +21,21 @@ Public Class SettingsTests
                                          End Sub
         Dim h As New Harness
         h.Handlers("FrmTR2147_設定") = setting
-        h.Step(Sub(d)
-                   d.subFkey_Press(17)
-                   d.subFkey_Press(7)
-                   d.subFkey_Press(6)
-               End Sub)
-        h.Step(Sub(d) d.subFkey_Press(1))
-        h.Run()
+        h.Run(Sub(d)
+                  d.subFkey_Press(17)
+                  d.subFkey_Press(7)
+                  d.subFkey_Press(6)
+              End Sub)
         Dim strPage3 = File.ReadAllText(Path.Combine(Harness.AppPath, "PRINTER", "PRINTER1.txt")).Split({"=== PAGE 3 ==="}, StringSplitOptions.None)(1)
         Assert.Contains("ページ: 3", Text.RegularExpressions.Regex.Replace(strPage3, " +", " "))
         blnOK = False
         h = New Harness
         h.Handlers("FrmTR2147_設定") = setting
-        h.Step(Sub(d)
-                   d.subFkey_Press(7)
-                   d.subFkey_Press(17)
-                   d.subFkey_Press(7)
-               End Sub)
-        h.Step(Sub(d) d.subFkey_Press(1))
-        h.Run()
+        h.Run(Sub(d)
+                  d.subFkey_Press(7)
+                  d.subFkey_Press(17)
+                  d.subFkey_Press(7)
+              End Sub)
         Assert.Equal({strNew, strNew, strNew}, lstOpened.ToArray())
     End Sub
 End Class
