@@ -98,8 +98,9 @@ Namespace Frm集計明細
                     If .intGroup >= 0 Then lstGroup.Add(New KeyValuePair(Of Integer, String)(.intGroup, kv.Value))
                 End With
             Next
-            Dim strGroup As String = String.Join(", ", lstGroup.OrderBy(Function(g) g.Key).Select(Function(g) g.Value))
-            lstSelect.AddRange(lstGroup.OrderBy(Function(g) g.Key).Select(Function(g) g.Value & " AS G" & g.Value))
+            Dim strColumns() As String = lstGroup.OrderBy(Function(g) g.Key).Select(Function(g) g.Value).ToArray()
+            Dim strGroup As String = String.Join(", ", strColumns)
+            lstSelect.AddRange(strColumns.Select(Function(c) c & " AS G" & c))
             For Each kv In mstr取得列
                 If gPara取得(kv.Key).blnGetFlag Then lstSelect.Add(kv.Value)
             Next
