@@ -1849,7 +1849,7 @@ Public Class mFrmTR2147
         Dim w_int As Integer
         Dim w_Row As DataRow
         Dim w_strSelect As String = _
-                  "TENPO , SUB , LANK "
+                  "TENPO , SUB , SYOHN "
         Dim w_dtb As DataTable
         Dim w_dvw As DataView
         Dim w_drwM As DataRowView

@@ -21,9 +21,9 @@ Public Class AggregationTests
         Assert.Equal(12, gintDate_Max)
         Assert.Equal("20260401-20260430 26/04", Slot(1))
         Assert.Equal("20270301-20270331 27/03", Slot(12))
-        Assert.Equal({"1:1:4902:10", "1:2:4901:8", "1:3:4903:2", "2:1:4901:7", "2:2:4903:4", "2:3:4902:1",
+        Assert.Equal({"1:2:4901:8", "1:1:4902:10", "1:3:4903:2", "2:1:4901:7", "2:3:4902:1", "2:2:4903:4",
                       "99999:1:4901:15", "99999:2:4902:11", "99999:3:4903:6"}, Rows())
-        Assert.Equal(3D, CDec(gdtbMain.Rows(1)("KOSU_2")))
+        Assert.Equal(3D, CDec(gdtbMain.Rows(0)("KOSU_2")))
     End Sub
 
     <Fact>
@@ -65,7 +65,7 @@ Public Class AggregationTests
                d.subFkey_Press(5)
                strRows.Add(Rows())
            End Sub)
-        Assert.Equal({"1:1:4902:10", "1:2:4901:8", "2:1:4901:7", "2:2:4903:4"}, strRows(0))
+        Assert.Equal({"1:2:4901:8", "1:1:4902:10", "2:1:4901:7", "2:2:4903:4"}, strRows(0))
         Assert.Equal({"99999:1:4901:15", "99999:2:4902:11"}, strRows(1))
     End Sub
 

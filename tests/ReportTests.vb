@@ -30,7 +30,7 @@ Public Class ReportTests
         Assert.Contains("店舗 店舗合計", strPage(2))
         Assert.Contains("順位 商品 商品名称 定価 原価 売価 合計 26/05 26/06", strPage(0))
         Dim strRows = strPage(0).SkipWhile(Function(s) Not s.StartsWith("順位")).Skip(1).ToArray()
-        Assert.Equal({"1 4902 麦茶 280 150.00 250 10 10 0", "2 4901 緑茶 160 90.00 150 3 3 0", "本店 合計 13 13 0"}, strRows)
+        Assert.Equal({"2 4901 緑茶 160 90.00 150 3 3 0", "1 4902 麦茶 280 150.00 250 10 10 0", "本店 合計 13 13 0"}, strRows)
         Assert.Contains("店舗コード: 0 ～ 99999", strPage(0)(3))
         Assert.Contains("ベスト: 999", String.Join(vbLf, strPage(0)))
         Assert.Contains("ページ: 1 / 1", strPage(2)(1))
