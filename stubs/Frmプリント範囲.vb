@@ -401,8 +401,15 @@ Namespace Frmプリント範囲
             SelectNextControl(CType(sender, Control), True, True, True, True)
         End Sub
 
+        ''' <summary>A valid yyyy/MM in a 年月 box puts the first day of that month into the 日付 box of the same side.</summary>
         Private Sub subTxt_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
-            RaiseEvent Frmプリント範囲_Txtchg(CInt(CType(sender, Control).Tag))
+            Dim i As Integer = CInt(CType(sender, Control).Tag)
+            Dim dblValue As Double
+            RaiseEvent Frmプリント範囲_Txtchg(i)
+            If i = C_年月項目 AndAlso fnc値Chk(i, CType(sender, TextBox).Text, dblValue) Then
+                Dim txt日付 As TextBox = If(sender Is txt年月From, txt日付From, txt日付To)
+                txt日付.Text = Date.FromOADate(dblValue).ToString("yyyy/MM/dd")
+            End If
         End Sub
 
         Private Sub subChk_Changed(ByVal intGroup As Integer, ByVal intNo As Integer)

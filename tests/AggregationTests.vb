@@ -39,8 +39,8 @@ Public Class AggregationTests
                d.subFkey_Press(5)
                strSlots.Add(Slot(1) & " | " & Slot(12))
                d.rbn2_6.Checked = True
-               d.txt日付From.Text = "2026/03/25"
-               d.txt日付To.Text = "2026/05/10"
+               d.txt年月From.Text = "2026/04"
+               d.txt年月To.Text = "2026/05"
                d.subFkey_Press(5)
                strSlots.Add(gintDate_Max & " " & Slot(1) & " | " & Slot(2))
            End Sub)
@@ -81,11 +81,11 @@ Public Class AggregationTests
                        strMsg.Add(d.CntFP.mcntFPstrMsg)
                        d.chk1_1.Checked = True
                        d.rbn2_6.Checked = True
-                       d.txt日付From.Text = "2025/12/01"
-                       d.txt日付To.Text = "2026/12/16"
+                       d.txt年月From.Text = "2025/12"
+                       d.txt年月To.Text = "2026/12"
                        d.subFkey_Press(5)
                        strMsg.Add(d.CntFP.mcntFPstrMsg)
-                       d.txt日付From.Text = "2026/01/01"
+                       d.txt年月From.Text = "2026/01"
                        d.txt店舗From.Text = "5"
                        d.txt店舗To.Text = "6"
                        d.subFkey_Press(5)
