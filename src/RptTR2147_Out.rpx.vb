@@ -805,10 +805,10 @@ Public Class RptTR2147_Out
                             dtbTitle.Rows.Add(row)
                         End If
 
-                        ' A flag of 10 adds a row whose FROM is 自由選択 and which never prints a TO.
-                        ' When gintIni処理店舗 is not 99999, the store condition can then give two
+                        ' A flag of 10 or 11 adds a row whose FROM is 自由選択 and which never prints a
+                        ' TO. When gintIni処理店舗 is not 99999, the store condition can then give two
                         ' rows with the same POSY.
-                        If .gudt項目Data(intI).mintFlag = 10 Or .gudt項目Data(intI).mintFlag = 10 Then
+                        If .gudt項目Data(intI).mintFlag = 10 Or .gudt項目Data(intI).mintFlag = 11 Then
                             '小項目がある場合の処理(自由選択)
                             intJ = intJ + 1
                             row = dtbTitle.NewRow

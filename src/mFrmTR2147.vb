@@ -669,6 +669,7 @@ Public Class mFrmTR2147
                         If mdecRec_Cnt > 0 Then
                             gintPrintType = 1
                             wFrmRptPrint.ShowDialog()
+                            wFrmRptPrint.Dispose()
                             wFrmRptPrint = Nothing
                         End If
                     End If
@@ -681,6 +682,7 @@ Public Class mFrmTR2147
                             SubMSG_Display_1(24, 24)
                             gintPrintType = 2
                             wFrmRptPrint.ShowDialog()
+                            wFrmRptPrint.Dispose()
                             wFrmRptPrint = Nothing
                             '処理終了表示
                             SubMSG_Display_1(25, 25)
@@ -700,6 +702,7 @@ Public Class mFrmTR2147
                                 SubMSG_Display_1(28, 28)
                                 gintPrintType = 3
                                 wFrmRptPrint.ShowDialog()
+                                wFrmRptPrint.Dispose()
                                 wFrmRptPrint = Nothing
                                 '処理終了表示
                                 SubMSG_Display_1(29, 29)
