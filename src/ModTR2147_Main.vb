@@ -581,7 +581,7 @@ Module ModTR2147_Main
 
     ''' <summary>
     ''' Shows message (intMsg1, intMsg2) in the function-key panel; if the message is not found, the
-    ''' previous text remains. The print key is redrawn and the panel refreshed either way.
+    ''' previous text remains. The message line is redrawn and the panel refreshed either way.
     ''' </summary>
     Public Sub SubMSG_Display_1(ByVal intMsg1 As Integer, ByVal intMsg2 As Integer)
 
@@ -591,7 +591,7 @@ Module ModTR2147_Main
             End If
         End With
 
-        gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
         gFrmプリント範囲.CntFP.Refresh()
 
 

@@ -394,9 +394,9 @@ Public Class mFrmTR2147
             .CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
             .CntHP.mcntHP_NAME(7) = "担当者:"
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
-            ' Header slot 11 (C_担当者) shows the configured printer name when one is set.
+            ' Header slot 11 shows the configured printer name when one is set.
             If Len(mXml画面定義.Xmlプリンター.Trim) > 0 Then
-                .CntHP.mcntHP_NAME(C_担当者) = mXml画面定義.Xmlプリンター
+                .CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター
             End If
             .CntHP.mcntHP_Disp()
             'フッター表示
@@ -509,7 +509,7 @@ Public Class mFrmTR2147
     Public Sub gFrmプリント範囲_ShownGo()
 
         With gFrmプリント範囲
-            .CntHP.mcntHP_NAME(C_基本) = gHeaderTitle
+            .CntHP.mcntHP_NAME(0) = gHeaderTitle
             .CntHP.mcntHP_Disp()
             If gintIni処理店舗 <> 99999 Then
                 gFrmプリント範囲.gudt項目Data(C_店舗).mintToTxtFlag = 0
@@ -741,7 +741,7 @@ Public Class mFrmTR2147
             ' the period check appends its own note.
             If .mblnERR_On = True Then
                 With gobjCommDB
-                    If .FncGET_MSG(C_F設定, C_F設定) Then
+                    If .FncGET_MSG(17, 17) Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -754,7 +754,7 @@ Public Class mFrmTR2147
             If Not ((.chk1_1.Checked = True) Or (.chk1_2.Checked = True)) Then
                 '警告メッセージ表示
                 With gobjCommDB
-                    If .FncGET_MSG(C_F設定, C_F設定) Then
+                    If .FncGET_MSG(17, 17) Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -776,7 +776,7 @@ Public Class mFrmTR2147
                     ' months; a count of 12 is rejected as 13.
                     If (.mint通算月数 + 1) > 12 Then
                         With gobjCommDB
-                            If .FncGET_MSG(C_F設定, C_F設定) Then
+                            If .FncGET_MSG(17, 17) Then
                                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1 & "(12ヶ月を越しました。)"
                             End If
                         End With
@@ -939,8 +939,8 @@ Public Class mFrmTR2147
 
 
         With gFrmプリント範囲
-            .CntFP.mcntFPintPbar(C_基本) = gdtbMain.Rows.Count
-            .CntFP.mcntFPintPbar(C_バラ) = 0
+            .CntFP.mcntFPintPbar(0) = gdtbMain.Rows.Count
+            .CntFP.mcntFPintPbar(1) = 0
             .CntFP.cntsubFP_Disp(6)
             .CntFP.Refresh()
         End With
@@ -948,7 +948,7 @@ Public Class mFrmTR2147
         fncCSV_Write_Item = True
         For w_int = 0 To gdtbMain.Rows.Count - 1
             ' The progress maximum is the row count.
-            gFrmプリント範囲.CntFP.mcntFPintPbar(C_バラ) = w_int
+            gFrmプリント範囲.CntFP.mcntFPintPbar(1) = w_int
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
             gFrmプリント範囲.CntFP.Refresh()
             w_Row = gdtbMain.Rows(w_int)
@@ -1325,14 +1325,14 @@ Public Class mFrmTR2147
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm7 = strData(7)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm8 = strData(8)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm10 = strData(C_得意先)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm11 = strData(C_担当者)
+        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm11 = strData(11)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm12 = strData(12)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm14 = strData(C_レポート)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm15 = strData(C_レジ)
+        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm15 = strData(15)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm17 = strData(C_F設定)
+        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm17 = strData(17)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm18 = strData(18)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm19 = strData(19)
         gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm20 = strData(20)
@@ -1367,16 +1367,16 @@ Public Class mFrmTR2147
             .mblnchkNm1Flag = CBool(strData(7))
             .mintchkNm1_X = CInt(strData(8))
             .mintchkNm1_Y = CInt(strData(9))
-            .mstrchkNm1 = strData(C_得意先)
+            .mstrchkNm1 = strData(10)
 
-            .mblnchkNm2Flag = CBool(strData(C_担当者))
+            .mblnchkNm2Flag = CBool(strData(11))
             .mintchkNm2_X = CInt(strData(12))
             .mintchkNm2_Y = CInt(strData(13))
-            .mstrchkNm2 = strData(C_レポート)
+            .mstrchkNm2 = strData(14)
 
-            .mblnchkNm3Flag = CBool(strData(C_レジ))
+            .mblnchkNm3Flag = CBool(strData(15))
             .mintchkNm3_X = CInt(strData(16))
-            .mintchkNm3_Y = CInt(strData(C_F設定))
+            .mintchkNm3_Y = CInt(strData(17))
             .mstrchkNm3 = strData(18)
 
             .mblnchkNm4Flag = CBool(strData(19))
@@ -1413,16 +1413,16 @@ Public Class mFrmTR2147
             .mblnchkNm1Flag = CBool(strData(7))
             .mintchkNm1_X = CInt(strData(8))
             .mintchkNm1_Y = CInt(strData(9))
-            .mstrchkNm1 = strData(C_得意先)
+            .mstrchkNm1 = strData(10)
 
-            .mblnchkNm2Flag = CBool(strData(C_担当者))
+            .mblnchkNm2Flag = CBool(strData(11))
             .mintchkNm2_X = CInt(strData(12))
             .mintchkNm2_Y = CInt(strData(13))
-            .mstrchkNm2 = strData(C_レポート)
+            .mstrchkNm2 = strData(14)
 
-            .mblnchkNm3Flag = CBool(strData(C_レジ))
+            .mblnchkNm3Flag = CBool(strData(15))
             .mintchkNm3_X = CInt(strData(16))
-            .mintchkNm3_Y = CInt(strData(C_F設定))
+            .mintchkNm3_Y = CInt(strData(17))
             .mstrchkNm3 = strData(18)
 
             .mblnchkNm4Flag = CBool(strData(19))
@@ -1443,9 +1443,8 @@ Public Class mFrmTR2147
     End Sub
 
     ''' <summary>
-    ''' Item records need at least 19 fields. The constants used as indexes stand only for their
-    ''' numbers: C_得意先 10, C_担当者 11, C_レポート 14, C_レジ 15 and C_F設定 17. Text that is not numeric in a
-    ''' CInt or CLng field throws.
+    ''' Item records need at least 19 fields. Text that is not numeric in a CInt or CLng field
+    ''' throws.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         Dim w_int As Integer
@@ -1460,14 +1459,14 @@ Public Class mFrmTR2147
             .mintTabStop = CInt(strData(7))
             .mintHome = CInt(strData(8))
             .mintOrder = CInt(strData(9))
-            .mintNoteFlag = CInt(strData(C_得意先))
-            .mstrNoteContents = strData(C_担当者)
+            .mintNoteFlag = CInt(strData(10))
+            .mstrNoteContents = strData(11)
             .mintToTxtFlag = CInt(strData(12))
             .mlngInitFrom = CLng(strData(13))
-            .mlngInitTo = CLng(strData(C_レポート))
-            .mintNnsMaxByte = CInt(strData(C_レジ))
+            .mlngInitTo = CLng(strData(14))
+            .mintNnsMaxByte = CInt(strData(15))
             .mintCopyFlag = CInt(strData(16))
-            .mstrMemo1 = strData(C_F設定)
+            .mstrMemo1 = strData(17)
             .mstrMemo2 = strData(18)
         End With
 
@@ -1880,9 +1879,9 @@ Public Class mFrmTR2147
             Call sub日付範囲_Set()
             Call sub集計明細_共通項目作成()
             ' Slot 3 is the store filter and slot 10 is the product filter, the same slots used in
-            ' sub集計明細_共通項目作成. The C_得意先 index evaluates to 10.
+            ' sub集計明細_共通項目作成.
             gFrm集計明細.gPara基本(3).intGroup = C_基本
-            gFrm集計明細.gPara基本(C_得意先).intGroup = C_バラ
+            gFrm集計明細.gPara基本(10).intGroup = C_バラ
 
             gFrm集計明細.gPara取得(51).blnGetFlag = True
 
@@ -1985,7 +1984,7 @@ Public Class mFrmTR2147
             ' box when store entry is disabled. Callers skip output because mdecRec_Cnt is 0.
             If mdecRec_Cnt = 0 Then
                 With gobjCommDB
-                    If .FncGET_MSG(C_レジ, C_レジ) Then
+                    If .FncGET_MSG(15, 15) Then
                         MsgBox(.mstrMsg_1)
                     End If
                 End With
