@@ -547,7 +547,7 @@ Public Class RptTR2147_Out
         Dim intB As Integer               'ヘッダー項目クラス取得処理用
         Dim intC As Integer 'ヘッダー項目クラス取得処理用
 
-        intB = 1
+        intB = C_ヘッダー1
 
         'ヘッダー項目印字設定
         lbltenpo.Text = gudt帳票ヘッダー項目Data(intB).mstrHeaderNm1
@@ -675,69 +675,69 @@ Public Class RptTR2147_Out
         ' only when its group flag is 1. It reads as the group name, two spaces, then the chosen
         ' option name for a value from 1 to 8. Any other value leaves the label visible with its
         ' layout text.
-        If gudtラジオボックス項目Data(2).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
             lbl11.Visible = True
             Select Case gintRbnFlag2
                 Case Is = 1
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm1
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm1
                 Case Is = 2
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm2
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm2
                 Case Is = 3
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm3
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm3
                 Case Is = 4
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm4
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm4
                 Case Is = 5
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm5
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm5
                 Case Is = 6
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm6
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm6
                 Case Is = 7
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm7
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm7
                 Case Is = 8
-                    lbl11.Text = gudtラジオボックス項目Data(2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(2).mstrchkNm8
+                    lbl11.Text = gudtラジオボックス項目Data(C_ラジオ2).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ2).mstrchkNm8
             End Select
         End If
 
-        If gudtラジオボックス項目Data(1).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(C_ラジオ1).mintFlag = 1 Then
             lbl12.Visible = True
             Select Case gintRbnFlag1
                 Case Is = 1
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm1
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm1
                 Case Is = 2
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm2
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm2
                 Case Is = 3
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm3
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm3
                 Case Is = 4
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm4
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm4
                 Case Is = 5
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm5
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm5
                 Case Is = 6
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm6
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm6
                 Case Is = 7
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm7
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm7
                 Case Is = 8
-                    lbl12.Text = gudtラジオボックス項目Data(1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(1).mstrchkNm8
+                    lbl12.Text = gudtラジオボックス項目Data(C_ラジオ1).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ1).mstrchkNm8
             End Select
         End If
 
-        If gudtラジオボックス項目Data(3).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(C_ラジオ3).mintFlag = 1 Then
             lbl13.Visible = True
             Select Case gintRbnFlag3
                 Case Is = 1
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm1
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm1
                 Case Is = 2
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm2
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm2
                 Case Is = 3
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm3
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm3
                 Case Is = 4
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm4
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm4
                 Case Is = 5
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm5
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm5
                 Case Is = 6
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm6
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm6
                 Case Is = 7
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm7
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm7
                 Case Is = 8
-                    lbl13.Text = gudtラジオボックス項目Data(3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(3).mstrchkNm8
+                    lbl13.Text = gudtラジオボックス項目Data(C_ラジオ3).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(C_ラジオ3).mstrchkNm8
             End Select
         End If
 
@@ -779,7 +779,7 @@ Public Class RptTR2147_Out
         For intI = 1 To 23
             With gFrmプリント範囲
                 Select Case intI
-                    Case Is = 1
+                    Case Is = C_店舗
                         ' The store condition is listed when its flag is 1, and also whenever
                         ' gintIni処理店舗 is not 99999. A TO value is taken only when gintIni処理店舗 =
                         ' 99999. Otherwise TOFLAG keeps its default 0 and just FROM prints.
@@ -821,7 +821,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = 0
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 2
+                    Case Is = C_年月
                         ' The year-month row depends on lbl年月 being visible on the form, not on
                         ' the flag in gudt項目Data.
                         If gFrmプリント範囲.lbl年月.Visible = True Then
@@ -843,7 +843,7 @@ Public Class RptTR2147_Out
                             dtbTitle.Rows.Add(row)
                         End If
 
-                    Case Is = 3
+                    Case Is = C_日付
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -870,7 +870,7 @@ Public Class RptTR2147_Out
                         End If
                     ' Conditions 4 to 23 follow one pattern: flag 1 adds a row with the form's
                     ' From and To text and the item's own mintToTxtFlag.
-                    Case Is = 4
+                    Case Is = C_大分
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -889,7 +889,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 5
+                    Case Is = C_分類
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -908,7 +908,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 6
+                    Case Is = C_部門
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -943,7 +943,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = 0
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 7
+                    Case Is = C_仕入先
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -975,7 +975,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = 0
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 8
+                    Case Is = C_メーカー
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1007,7 +1007,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = 0
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 9
+                    Case Is = C_商品
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1026,7 +1026,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 10
+                    Case Is = C_得意先
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1045,7 +1045,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 11
+                    Case Is = C_担当者
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1064,7 +1064,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 12
+                    Case Is = C_クラス
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1083,7 +1083,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 13
+                    Case Is = C_委託
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1103,7 +1103,7 @@ Public Class RptTR2147_Out
                             dtbTitle.Rows.Add(row)
                         End If
 
-                    Case Is = 14
+                    Case Is = C_レポート
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1122,7 +1122,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 15
+                    Case Is = C_レジ
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1141,7 +1141,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 16
+                    Case Is = C_品番
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1160,7 +1160,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 17
+                    Case Is = C_カラー
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1179,7 +1179,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 18
+                    Case Is = C_サイズ
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1198,7 +1198,7 @@ Public Class RptTR2147_Out
                             '               0:個別指定（FROMのみ）
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 19
+                    Case Is = C_季節
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1231,7 +1231,7 @@ Public Class RptTR2147_Out
                             dtbTitle.Rows.Add(row)
                         End If
 
-                    Case Is = 20
+                    Case Is = C_年月日
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1247,7 +1247,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = .gudt項目Data(intI).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 21
+                    Case Is = C_年月日２
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1263,7 +1263,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = .gudt項目Data(intI).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 22
+                    Case Is = C_年月日３
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1
@@ -1279,7 +1279,7 @@ Public Class RptTR2147_Out
                             row("TOFLAG") = .gudt項目Data(intI).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                    Case Is = 23
+                    Case Is = C_年月日４
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             'FROM値取得処理
                             intJ = intJ + 1

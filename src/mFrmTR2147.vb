@@ -455,13 +455,13 @@ Public Class mFrmTR2147
             '担当者名称
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "#0")
             .CntHP.mcntHP_Disp()
-            .Fkey(1) = True     'この場所でないと使用不可になります
-            .Fkey(3) = True     'この場所でないと使用不可になります
-            .Fkey(5) = True
-            .Fkey(6) = True
-            .Fkey(7) = True
-            .Fkey(8) = True
-            .Fkey(13) = True
+            .Fkey(C_F終了) = True     'この場所でないと使用不可になります
+            .Fkey(C_F中止) = True     'この場所でないと使用不可になります
+            .Fkey(C_F印刷) = True
+            .Fkey(C_F即印刷) = True
+            .Fkey(C_FＰＤＦ) = True
+            .Fkey(C_FＣＳＶ) = True
+            .Fkey(C_F担当) = True
             .Fkey(C_F設定) = True
             .subFkey_Function()
             ' A terminal whose processing store is 99999 starts with both 個別店舗 and 店舗合計 ticked.
