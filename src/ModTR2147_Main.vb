@@ -11,7 +11,7 @@ Module ModTR2147_Main
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String
     Public gstrIniCSV_READ_PATHLast As String
@@ -611,7 +611,7 @@ Module ModTR2147_Main
         If intTenpo = 99999 Then intTenpo = 0
 
         '-- 商品名称  
-        '-- lngCd  --monxh番号
+        '-- lngCd  --商品番号
         strSearchKey(0) = intTenpo
         strSearchKey(1) = lngCd
 

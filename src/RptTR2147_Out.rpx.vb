@@ -5,7 +5,7 @@ Public Class RptTR2147_Out
 
     Public Sub New()
         ' In VB, field initializers run right after MyBase.New and before the rest of this
-        ' constructor. That includes the mintDitailMax row count.
+        ' constructor. That includes the mintDetailMax row count.
         MyBase.New()
 
         ' Setting the WithEvents section fields to Nothing detaches any handler before
@@ -134,7 +134,7 @@ Public Class RptTR2147_Out
     Private lblSYOHN_NM As DataDynamics.ActiveReports.Label
     Private Label2 As DataDynamics.ActiveReports.Label
     Private Label7 As DataDynamics.ActiveReports.Label
-    Private txtxtKOSU12 As DataDynamics.ActiveReports.TextBox
+    Private txtKOSU12 As DataDynamics.ActiveReports.TextBox
     Private Line As DataDynamics.ActiveReports.Line
     Private TextBox As DataDynamics.ActiveReports.TextBox
     Private TextBox1 As DataDynamics.ActiveReports.TextBox
@@ -172,7 +172,7 @@ Public Class RptTR2147_Out
     '初期化処理は InitializeReport() 呼び出しの後で追加します。
 
     Private mintI As Integer = 0
-    Private i As Integer = 1
+    Private mintColorCnt As Integer = 1
     Private mintGyo As Integer
     Private mintDataMax As Integer
     ''' <summary>
@@ -180,7 +180,7 @@ Public Class RptTR2147_Out
     ''' before New is called. Rows added afterwards are never fetched. The progress bar total set in
     ''' DataInitialize and the end-of-data test in FetchData both use this same count.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
     Private mintMaxPage As Integer
     Private mintPage As Integer
     Private mbln1LinePrint As Boolean
@@ -304,7 +304,7 @@ Public Class RptTR2147_Out
         Me.lblSYOHN_NM = CType(Me.Detail.Controls(16), DataDynamics.ActiveReports.Label)
         Me.Label2 = CType(Me.Detail.Controls(17), DataDynamics.ActiveReports.Label)
         Me.Label7 = CType(Me.Detail.Controls(18), DataDynamics.ActiveReports.Label)
-        Me.txtxtKOSU12 = CType(Me.GrpFTENPO.Controls(0), DataDynamics.ActiveReports.TextBox)
+        Me.txtKOSU12 = CType(Me.GrpFTENPO.Controls(0), DataDynamics.ActiveReports.TextBox)
         Me.Line = CType(Me.GrpFTENPO.Controls(1), DataDynamics.ActiveReports.Line)
         Me.TextBox = CType(Me.GrpFTENPO.Controls(2), DataDynamics.ActiveReports.TextBox)
         Me.TextBox1 = CType(Me.GrpFTENPO.Controls(3), DataDynamics.ActiveReports.TextBox)
@@ -377,7 +377,7 @@ Public Class RptTR2147_Out
         Me.Fields.Add("KOSU_12")
 
         'ダミーデータ追加による色判定の為、カウント用変数イニシャライズ
-        i = 0
+        mintColorCnt = 0
 
         'ヘッダー情報設定
         Me.Fields("TITLE").Value = gHeaderTitle      'タイトル設定
@@ -393,7 +393,7 @@ Public Class RptTR2147_Out
         Me.Fields("DATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
 
         'プログレスバー用データセット
-        gFrmプリント範囲.CntFP.mcntFPintPbar(0) = mintDitailMax
+        gFrmプリント範囲.CntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 
@@ -407,7 +407,7 @@ Public Class RptTR2147_Out
         ' Data ends once mintI reaches the row count. With 3 rows the calls read rows 0, 1 and 2,
         ' and the fourth call sets EOF. An empty gdtbMain ends on the first call, so no detail
         ' prints.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -527,16 +527,16 @@ Public Class RptTR2147_Out
         Me.Detail.AddBookmark("(店舗：" & lblH_TENPO_CD.Text & ")" & lblH_TENPO_NM.Text & "\" & "(商品：" & lblSYOHN.Text & ")" & lblSYOHN_NM.Text)
 
         '背景色設定
-        If i Mod 2 = 0 Then
-            ' i is set to 0 in DataInitialize before any detail formats, so the first detail is
-            ' WhiteSmoke and rows alternate from there. The counter is never reset per store, so
-            ' the banding carries on across store groups.
+        If mintColorCnt Mod 2 = 0 Then
+            ' mintColorCnt is set to 0 in DataInitialize before any detail formats, so the first
+            ' detail is WhiteSmoke and rows alternate from there. The counter is never reset per
+            ' store, so the banding carries on across store groups.
             Me.Detail.BackColor = System.Drawing.Color.WhiteSmoke
         Else
             Me.Detail.BackColor = System.Drawing.Color.White
         End If
 
-        i = i + 1
+        mintColorCnt = mintColorCnt + 1
     End Sub
 
     ''' <summary>
@@ -630,20 +630,20 @@ Public Class RptTR2147_Out
 
         '帳票用のテーブルを作成
         Dim dtbTitle As New DataTable
-        Dim dtbviEW As DataView
+        Dim dtbVIEW As DataView
         Dim dtbRELOAD As DataTable
         Dim strSORT As String
         Dim intMAX As Integer
 
         strSORT = " POSY "
-        subdtbTilet_New_Set(dtbTitle)
+        subdtbTitle_New_Set(dtbTitle)
 
         ' intMAX starts at -1, and Sub検索条件格納 adds one for each row it adds, so afterwards it is
         ' the last row index: 4 rows give 3. With no rows it stays -1 and nothing is printed.
         intMAX = -1
         Sub検索条件格納(dtbTitle, intMAX)
 
-        dtbviEW = dtbTitle.DefaultView
+        dtbVIEW = dtbTitle.DefaultView
 
         ' Clone copies only the columns and their defaults. The sorted rows are then imported into
         ' an empty table with the same schema.
@@ -651,13 +651,13 @@ Public Class RptTR2147_Out
 
         ' Order matters because Sub検索条件設定 places rows by position. The row with the smallest POSY
         ' goes to lbl1, the next to lbl2, and so on.
-        dtbviEW.Sort = strSORT
+        dtbVIEW.Sort = strSORT
 
         Dim ROW As DataRowView
 
         ' Iterating the DataView yields rows in sorted order. ImportRow copies each one into
         ' dtbRELOAD, whose row order then matches the sort.
-        For Each ROW In dtbviEW
+        For Each ROW In dtbVIEW
             dtbRELOAD.ImportRow(ROW.Row)
         Next
 
@@ -748,7 +748,7 @@ Public Class RptTR2147_Out
     ''' never set still reads "" and 0. CInt(row("TOFLAG")) therefore never meets DBNull, and such a
     ''' row prints FROM only.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         ' Clear removes rows only, not columns. The column adds below assume the table has no
         ' columns yet, since adding an existing name throws DuplicateNameException.

@@ -250,7 +250,7 @@ Public Class mFrmTR2147
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -731,8 +731,8 @@ Public Class mFrmTR2147
     End Sub
 
     Private Function fnc実行条件チェック() As Boolean
-        Dim w_lngMaxD As Integer
-        Dim w_lngMinD As Integer
+        Dim w_intMaxD As Integer
+        Dim w_intMinD As Integer
 
         fnc実行条件チェック = True
         With gFrmプリント範囲
@@ -766,11 +766,11 @@ Public Class mFrmTR2147
             '期間指定の範囲は上限１２ヶ月まで
             If gintRbnFlag2 = 6 Then
                 '期間チェック
-                w_lngMinD = Replace(.txt日付From.Text, "/", "")
-                w_lngMaxD = Replace(.txt日付To.Text, "/", "")
+                w_intMinD = Replace(.txt日付From.Text, "/", "")
+                w_intMaxD = Replace(.txt日付To.Text, "/", "")
                 With gobj日付管理
-                    .mintStartDate = w_lngMinD
-                    .mintEndDate = w_lngMaxD
+                    .mintStartDate = w_intMinD
+                    .mintEndDate = w_intMaxD
                     .Fnc日付範囲取得()
                     ' mint通算月数 plus one is the inclusive length. A count of 11 passes as 12
                     ' months; a count of 12 is rejected as 13.
