@@ -469,12 +469,11 @@ Module ModTR2147_Main
     Public Function FncMAKER_GET() As String
 
         Dim P_cls商品 As clsSYOHN.mclsSYOHN = gobjSyohn
-        Dim i As Integer = 0
         Dim strAns As String = ""
 
-        If P_cls商品.mudtSYOHN(i).mintMAKER > 0 Then
+        If P_cls商品.mudtSYOHN(0).mintMAKER > 0 Then
             gobjMaker.mintKaisya = gintIni会社
-            gobjMaker.mintCd = P_cls商品.mudtSYOHN(i).mintMAKER
+            gobjMaker.mintCd = P_cls商品.mudtSYOHN(0).mintMAKER
             If gobjMaker.fncMaker_Check = True Then
                 strAns = gobjMaker.mstrMaker_Name
             End If
@@ -488,28 +487,26 @@ Module ModTR2147_Main
     Public Function FncHINBAN_GET() As String
 
         Dim P_cls商品 As clsSYOHN.mclsSYOHN = gobjSyohn
-        Dim i As Integer = 0
         Dim strAns As String = ""
-        strAns = P_cls商品.mudtSYOHN(i).mstrHINBAN
+        strAns = P_cls商品.mudtSYOHN(0).mstrHINBAN
         Return strAns
     End Function
 
     Public Function FncCOLOR_GET() As String
 
         Dim P_cls商品 As clsSYOHN.mclsSYOHN = gobjSyohn
-        Dim i As Integer = 0
         Dim strAns As String = ""
 
         ' A value of 1 takes the colour text stored on the product. Any other value looks the
         ' colour number up in the name table under main code 8, and a colour number of 0 or less
         ' gives "".
         If gintColor_Select = 1 Then
-            strAns = P_cls商品.mudtSYOHN(i).mstrCOLOR
+            strAns = P_cls商品.mudtSYOHN(0).mstrCOLOR
         Else
-            If P_cls商品.mudtSYOHN(i).mintCOLONO > 0 Then
+            If P_cls商品.mudtSYOHN(0).mintCOLONO > 0 Then
                 gobjSNAME.mintKaisya = gintIni会社
                 gobjSNAME.mintMain = 8
-                gobjSNAME.mlngSub = P_cls商品.mudtSYOHN(i).mintCOLONO
+                gobjSNAME.mlngSub = P_cls商品.mudtSYOHN(0).mintCOLONO
                 If gobjSNAME.fncSname_Check() = True Then
                     strAns = gobjSNAME.mstrSname_Name
                 End If
@@ -521,18 +518,17 @@ Module ModTR2147_Main
     Public Function FncSIZE_GET() As String
 
         Dim P_cls商品 As clsSYOHN.mclsSYOHN = gobjSyohn
-        Dim i As Integer = 0
         Dim strAns As String = ""
 
         ' A value of 1 takes the size text stored on the product. Otherwise the size number is
         ' looked up under main code 6, and 0 or less gives "".
         If gintSize_Select = 1 Then
-            strAns = P_cls商品.mudtSYOHN(i).mstrSSIZE
+            strAns = P_cls商品.mudtSYOHN(0).mstrSSIZE
         Else
-            If P_cls商品.mudtSYOHN(i).mintSIZENO > 0 Then
+            If P_cls商品.mudtSYOHN(0).mintSIZENO > 0 Then
                 gobjSNAME.mintKaisya = gintIni会社
                 gobjSNAME.mintMain = 6
-                gobjSNAME.mlngSub = P_cls商品.mudtSYOHN(i).mintSIZENO
+                gobjSNAME.mlngSub = P_cls商品.mudtSYOHN(0).mintSIZENO
                 If gobjSNAME.fncSname_Check() = True Then
                     strAns = gobjSNAME.mstrSname_Name
                 End If

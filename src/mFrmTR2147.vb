@@ -503,8 +503,6 @@ Public Class mFrmTR2147
 
 #Region "イベント取得"
     Public Sub gFrmプリント範囲_TxtIn(ByVal e As Integer)
-        Dim e1 As Integer
-        e1 = e
     End Sub
     Public Sub gFrmプリント範囲_ShownGo()
 
@@ -727,7 +725,6 @@ Public Class mFrmTR2147
                     End If
             End Select
         End With
-        e = 0
     End Sub
 
     Private Function fnc実行条件チェック() As Boolean
@@ -813,7 +810,6 @@ Public Class mFrmTR2147
         'CSV書込み
         Call gobjCommDB.pfcCSV_Write_Main()
         'ＣＳＶ書込みチェック
-        Dim w_File As String = gobjCommDB.mstrCSV_Write_File_Name
         Dim w_Status As Integer = gobjCommDB.mintCSV_Write_Status
         ' Status 0 means a file was chosen. Status 1, status 2 and any other value show messages
         ' 21, 22 and 20.
@@ -931,7 +927,6 @@ Public Class mFrmTR2147
     End Function
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim w_intCol As Integer = gdtbMain.Columns.Count
         Dim w_int As Integer = 0
         Dim w_int2 As Integer = 0
         Dim w_Row As DataRow
@@ -1313,39 +1308,36 @@ Public Class mFrmTR2147
     ''' Header records need at least 31 fields, and only fields 1 to 30 are kept.
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim w_int As Integer
-
-        w_int = intI
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm5 = strData(5)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm10 = strData(10)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm15 = strData(15)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm20 = strData(20)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm25 = strData(25)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(w_int).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm30 = strData(30)
 
     End Sub
     ''' <summary>
@@ -1354,9 +1346,7 @@ Public Class mFrmTR2147
     ''' 7, 11, 15, 19, 23 and 27.
     ''' </summary>
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim w_int As Integer
-        w_int = intI
-        With gudtチェックボックス項目Data(w_int)
+        With gudtチェックボックス項目Data(intI)
             .mintFlag = CInt(strData(1))
             .mstrGbxNm = strData(2)
             .mintLocationX = CInt(strData(3))
@@ -1400,9 +1390,7 @@ Public Class mFrmTR2147
     ''' Same 31-field layout as the check box records.
     ''' </summary>
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim w_int As Integer
-        w_int = intI
-        With gudtラジオボックス項目Data(w_int)
+        With gudtラジオボックス項目Data(intI)
             .mintFlag = CInt(strData(1))
             .mstrGbxNm = strData(2)
             .mintLocationX = CInt(strData(3))
@@ -1447,9 +1435,7 @@ Public Class mFrmTR2147
     ''' throws.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim w_int As Integer
-        w_int = intI
-        With gudt項目Data(w_int)
+        With gudt項目Data(intI)
             .mstrName = strData(1)
             .mintFlag = CInt(strData(2))
             .mintKey = CInt(strData(3))
@@ -1812,7 +1798,6 @@ Public Class mFrmTR2147
 
         'PDF書込み先選択
         Call gobjCommDB.pfcCSV_Write_Main()
-        Dim w_File As String = gobjCommDB.mstrCSV_Write_File_Name
         Dim w_Status As Integer = gobjCommDB.mintCSV_Write_Status
         ' Same status convention as the CSV export, except that status 2 shows message 23.
         If w_Status <> 0 Then
