@@ -928,8 +928,8 @@ Public Class RptTR2147_Out
                             dtbTitle.Rows.Add(row)
                         End If
                         ' For conditions 1, 6, 7, 8 and 19, flag 10 or 11 lists the condition as
-                        ' 自由選択 with no TO. Condition 1 checks for 10 only. For conditions 6, 7, 8
-                        ' and 19 this replaces the FROM/TO row, because those rows need flag 1.
+                        ' 自由選択 with no TO. For conditions 6, 7, 8 and 19 this replaces the FROM/TO
+                        ' row, because those rows need flag 1.
                         If .gudt項目Data(intI).mintFlag = 10 Or .gudt項目Data(intI).mintFlag = 11 Then
                             '小項目がある場合の処理(自由選択)
                             intJ = intJ + 1
